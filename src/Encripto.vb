@@ -48,6 +48,9 @@ Public Class Encripto
             Throw fe
         Catch ex As Exception
             Throw ex
+        Finally
+            cs?.Close()
+            ct?.Dispose()
         End Try
     End Function
 
